@@ -45,6 +45,11 @@ Public Class Empresa
     Private _fechaMinima As Date
     Private _fechaMaxima As Date
 
+    Public Sub New()
+        _resolucionDTE = New Resolucion
+        _resolucionBoleta = New Resolucion
+    End Sub
+
     Public ReadOnly Property Id() As Long
         Get
             Return _id
