@@ -1,0 +1,199 @@
+' Part of the SQL Server stand-in (see Servidor.vb): the stored procedures that the program calls,
+' each a public method of this class named after the procedure, working on the tables of Datos.
+Imports System.Linq
+Imports System.Reflection
+
+''' <summary>One call: its parameters, the result sets it answers and what it changed.</summary>
+Public Class Llamada
+    Private ReadOnly _parametros As Dictionary(Of String, Object)
+    Public ReadOnly Resultados As New List(Of DataTable)
+    Public ReadOnly Cambios As New List(Of String)
+
+    Public Sub New(ByVal parametros As Dictionary(Of String, Object))
+        _parametros = parametros
+    End Sub
+
+    ''' <summary>The parameter's value; Nothing when it is null or was not sent.</summary>
+    Public Function P(ByVal nombre As String) As Object
+        Dim v As Object = Nothing
+        _parametros.TryGetValue(nombre, v)
+        Return v
+    End Function
+
+    ''' <summary>A number; a bit gives 1 or 0.</summary>
+    Public Function Num(ByVal nombre As String) As Long
+        If TypeOf P(nombre) Is Boolean Then Return If(CBool(P(nombre)), 1, 0)
+        Return If(P(nombre) Is Nothing, 0, CLng(P(nombre)))
+    End Function
+
+    Public Function Txt(ByVal nombre As String) As String
+        Return If(P(nombre) Is Nothing, "", CStr(P(nombre)).Trim())
+    End Function
+
+    Public Sub Devolver(ByVal tabla As DataTable)
+        Resultados.Add(tabla)
+    End Sub
+
+    Public Sub Cambio(ByVal texto As String)
+        Cambios.Add(texto)
+    End Sub
+End Class
+
+Public Class Procedimientos
+    Public ReadOnly Datos As DataSet
+
+    Public Sub New(ByVal datos As DataSet)
+        Me.Datos = datos
+    End Sub
+
+    ''' <summary>Runs one RPC and answers its tokens; a missing procedure or a failure answers an error.</summary>
+    Public Function Ejecutar(ByVal rpc As LectorRpc) As Byte()
+        Dim t As New Tds
+        Dim llamada As New Llamada(rpc.Parametros)
+        Dim linea As String = rpc.Procedimiento & " " & String.Join(" ", rpc.Orden.Select(Function(n) n & "=" & Mostrar(rpc.Parametros(n))))
+        Try
+            Dim metodo As MethodInfo = GetType(Procedimientos).GetMethod(rpc.Procedimiento, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase Or BindingFlags.DeclaredOnly)
+            If metodo Is Nothing OrElse Not rpc.Procedimiento.Contains("_") Then
+                Throw New ApplicationException("Could not find stored procedure '" & rpc.Procedimiento & "'.")
+            End If
+            SyncLock Datos
+                metodo.Invoke(Me, New Object() {llamada})
+            End SyncLock
+            For Each r As DataTable In llamada.Resultados
+                t.ConjuntoResultados(r)
+                linea &= " -> " & r.Rows.Count & " fila(s)"
+            Next
+            If llamada.Cambios.Count > 0 Then linea &= " -> " & llamada.Cambios.Count & " cambio(s): " & String.Join("; ", llamada.Cambios)
+            t.EstadoRetorno(0)
+            t.Done(&HFE, &H10, llamada.Cambios.Count)
+        Catch ex As Exception
+            Dim causa As Exception = If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex)
+            t.Error(50000, causa.Message, rpc.Procedimiento)
+            t.Done(&HFE, 2, 0)
+            linea &= " -> ERROR: " & causa.Message
+        End Try
+        Console.WriteLine(linea)
+        Return t.Bytes()
+    End Function
+
+    Private Shared Function Mostrar(ByVal v As Object) As String
+        If v Is Nothing Then Return "NULL"
+        If TypeOf v Is Date Then Return CDate(v).ToString("yyyy-MM-dd HH:mm:ss")
+        If TypeOf v Is String Then Return "'" & CStr(v) & "'"
+        Return CStr(v)
+    End Function
+
+#Region "Ayudas"
+
+    Private Function Filas(ByVal tabla As String, ByVal condicion As Func(Of DataRow, Boolean)) As List(Of DataRow)
+        Return Datos.Tables(tabla).Rows.Cast(Of DataRow)().Where(condicion).ToList()
+    End Function
+
+    ''' <summary>The rows of a table, with the named columns ("Nombre" or "Nombre=Origen"); all when none is named.</summary>
+    Private Function Vista(ByVal tabla As String, ByVal filas As IEnumerable(Of DataRow), ByVal ParamArray columnas() As String) As DataTable
+        Dim origen As DataTable = Datos.Tables(tabla)
+        If columnas.Length = 0 Then columnas = origen.Columns.Cast(Of DataColumn)().Select(Function(c) c.ColumnName).ToArray()
+        Dim resultado As New DataTable(tabla)
+        For Each c As String In columnas
+            Dim partes() As String = c.Split("="c)
+            resultado.Columns.Add(partes(0), origen.Columns(partes.Last()).DataType)
+        Next
+        For Each f As DataRow In filas
+            resultado.Rows.Add(columnas.Select(Function(c) f(c.Split("="c).Last())).ToArray())
+        Next
+        Return resultado
+    End Function
+
+    ''' <summary>A result set from computed rows; columnas is "Nombre:Tipo ...", such as "Id:Int64 Descripcion:String".</summary>
+    Private Shared Function Salida(ByVal columnas As String, ByVal filas As IEnumerable(Of Object())) As DataTable
+        Dim resultado As New DataTable
+        For Each c As String In columnas.Split(" "c)
+            resultado.Columns.Add(c.Split(":"c)(0), Type.GetType("System." & c.Split(":"c)(1)))
+        Next
+        For Each f As Object() In filas
+            resultado.Rows.Add(f)
+        Next
+        Return resultado
+    End Function
+
+    Private Shared Function Igual(ByVal valor As Object, ByVal numero As Long) As Boolean
+        Return valor IsNot DBNull.Value AndAlso CLng(valor) = numero
+    End Function
+
+    Private Function Cliente(ByVal rut As Long) As DataRow
+        Return Filas("Cliente", Function(f) Igual(f("Rut"), rut)).FirstOrDefault()
+    End Function
+
+#End Region
+
+#Region "Empresas (BD_ConnString)"
+
+    Public Sub spdte_Empresa_ObtenerPorRut(ByVal c As Llamada)
+        c.Devolver(Vista("Empresa", Filas("Empresa", Function(f) Igual(f("Rut"), c.Num("@rut")) AndAlso String.Equals(CStr(f("Dv")), c.Txt("@dv"), StringComparison.OrdinalIgnoreCase)),
+            "Id", "Rut", "Dv", "RazonSocial", "Menu_Sistema_Nuevo", "InfoDocImpuestosEspecificos", "EmailOrigenEnvioClientes", "EmailOrigenEnvioProveedores"))
+    End Sub
+
+    ''' <summary>With @todos = 0, the types that the company uses (Estado 1); with 1, every type and the company's Estado (0 when none).</summary>
+    Public Sub spdte_Empresa_ObtenerTiposDeDocumentosUsados(ByVal c As Llamada)
+        Dim tipos As New List(Of Object())
+        For Each tipo As DataRow In Datos.Tables("TipoDocumento").Rows
+            Dim uso As DataRow = Filas("EmpresaTipoDocumento", Function(f) Igual(f("EmpresaId"), c.Num("@idEmpresa")) AndAlso Igual(f("TipoDocumentoId"), CLng(tipo("Id")))).FirstOrDefault()
+            Dim estado As Integer = If(uso Is Nothing, 0, CInt(uso("Estado")))
+            If c.Num("@todos") = 1 OrElse estado = 1 Then tipos.Add(New Object() {tipo("Id"), tipo("CodigoSII"), tipo("Descripcion"), estado})
+        Next
+        c.Devolver(Salida("Id:Int64 CodigoSII:String Descripcion:String Estado:Int32", tipos))
+    End Sub
+
+    ''' <summary>Type 1 is the DTE resolution, 2 the boleta one; without @todasLasResoluciones only type 1.</summary>
+    Public Sub spdte_Empresa_ObtenerResoluciones(ByVal c As Llamada)
+        c.Devolver(Vista("Resolucion", Filas("Resolucion", Function(f) Igual(f("EmpresaId"), c.Num("@idEmpresa")) AndAlso (c.Num("@todasLasResoluciones") = 1 OrElse Igual(f("TipoResolucionId"), 1))),
+            "TipoResolucionId", "NumeroResolucion", "FechaResolucion", "FechaAutorizacion"))
+    End Sub
+
+    ''' <summary>The companies of a system whose name contains @filtro.</summary>
+    Public Sub spdte_Empresa_ObtenerPorFiltro(ByVal c As Llamada)
+        c.Devolver(Vista("Empresa", Filas("Empresa", Function(f) Igual(f("Sistema_Computacional_Id"), c.Num("@sistemaId")) AndAlso CStr(f("RazonSocial")).IndexOf(c.Txt("@filtro"), StringComparison.OrdinalIgnoreCase) >= 0),
+            "Id", "Rut", "Dv", "RazonSocial"))
+    End Sub
+
+    Public Sub spdte_Funcionario_ObtenerListaPorEmpresaId(ByVal c As Llamada)
+        c.Devolver(Vista("Funcionario", Filas("Funcionario", Function(f) Igual(f("EmpresaId"), c.Num("@llng_EmpresaId")))))
+    End Sub
+
+#End Region
+
+#Region "Perfilamiento (BD_ConnStringPerfilamiento)"
+
+    Public Sub spper_ClienteObtenerPorRut(ByVal c As Llamada)
+        c.Devolver(Vista("Cliente", Filas("Cliente", Function(f) Igual(f("Rut"), c.Num("@llng_Rut")))))
+    End Sub
+
+    Public Sub spper_ClienteObtenerSistemasComputacionalesGlobalesPorTipo(ByVal c As Llamada)
+        c.Devolver(Vista("SistemaGlobal", Filas("SistemaGlobal", Function(f) Igual(f("ClienteId"), c.Num("@llng_ClienteID")) AndAlso Igual(f("Tipo_De_Sistema_Computacional_Id"), c.Num("@llng_TSistema")))))
+    End Sub
+
+    ''' <summary>The system types in which the client has an active system.</summary>
+    Public Sub spper_ClienteObtenerTiposSistemasComputacionales(ByVal c As Llamada)
+        Dim tipos = Filas("SistemaGlobal", Function(f) Igual(f("ClienteId"), c.Num("@llng_ClienteID")) AndAlso CBool(f("Activo"))).Select(Function(f) CLng(f("Tipo_De_Sistema_Computacional_Id"))).Distinct().ToList()
+        c.Devolver(Vista("TipoSistema", Filas("TipoSistema", Function(f) tipos.Contains(CLng(f("Id")))), "Id", "Codigo", "Descripcion"))
+    End Sub
+
+    Public Sub spper_ClienteObtenerUsuarios(ByVal c As Llamada)
+        Dim ids = Filas("ClienteUsuario", Function(f) Igual(f("ClienteId"), c.Num("@llng_ClienteID"))).Select(Function(f) CLng(f("UsuarioId"))).ToList()
+        c.Devolver(Vista("Usuario", Filas("Usuario", Function(f) ids.Contains(CLng(f("Id"))))))
+    End Sub
+
+    ''' <summary>The systems of the client whose rut is given, with their type's code.</summary>
+    Public Sub spper_SistemaComputacionalGlobalObtenerPorRutEmpresa(ByVal c As Llamada)
+        Dim cli As DataRow = Cliente(c.Num("@lstr_rutEmpresa"))
+        Dim sistemas As New List(Of Object())
+        For Each s As DataRow In Filas("SistemaGlobal", Function(f) cli IsNot Nothing AndAlso Igual(f("ClienteId"), CLng(cli("Id"))))
+            Dim tipo As DataRow = Filas("TipoSistema", Function(f) Igual(f("Id"), CLng(s("Tipo_De_Sistema_Computacional_Id")))).First()
+            sistemas.Add(New Object() {tipo("Codigo"), s("Numero_Serie"), s("Tipo_De_Sistema_Computacional_Id"), s("Sistema_Computacional_Id")})
+        Next
+        c.Devolver(Salida("Codigo_Tipo_Sistema:String Numero_Serie:Int32 Tipo_De_Sistema_Computacional_Id:Int32 Sistema_Computacional_Id:Int32", sistemas))
+    End Sub
+
+#End Region
+
+End Class
