@@ -48,6 +48,8 @@ Public Class Empresa
     Public Sub New()
         _resolucionDTE = New Resolucion
         _resolucionBoleta = New Resolucion
+        _fechaMinima = New Date(1900, 1, 1)
+        _fechaMaxima = Date.Today
     End Sub
 
     Public ReadOnly Property Id() As Long
