@@ -160,6 +160,101 @@ Public Class Procedimientos
         c.Devolver(Vista("Funcionario", Filas("Funcionario", Function(f) Igual(f("EmpresaId"), c.Num("@llng_EmpresaId")))))
     End Sub
 
+    Public Sub spdte_RegistrarAccion(ByVal c As Llamada)
+        Datos.Tables("Accion").Rows.Add(c.Num("@idEmpresa"), c.Txt("@usuario"), c.Txt("@accion"), Date.Now)
+        c.Cambio("Accion " & c.Num("@idEmpresa") & " '" & c.Txt("@accion") & "'")
+    End Sub
+
+    ''' <summary>Each flag: 1 enables the type for the company, -1 marks it unused, 0 leaves it as it is.</summary>
+    Public Sub spint_Empresa_ModificarTiposDeDocumentosUsadosPorEmpresa(ByVal c As Llamada)
+        Dim codigos As New Dictionary(Of String, String) From {
+            {"@usaFacturaElectronica", "33"}, {"@usaFacturaExentaElectronica", "34"}, {"@usaFacturaDeCompraElectronica", "46"},
+            {"@usaGuiaDeDespachoElectronica", "52"}, {"@usaNotaDeDebitoElectronica", "56"}, {"@usaNotaDeCreditoElectronica", "61"},
+            {"@usaBoletaElectronica", "39"}, {"@usaBoletaExentaElectronica", "41"}, {"@usaDocumentosDeExportacion", "110"}}
+        Dim idEmpresa As Long = c.Num("@idEmpresa")
+        For Each par In codigos
+            Dim estado As Long = c.Num(par.Key)
+            If estado = 0 Then Continue For
+            Dim tipo As DataRow = Filas("TipoDocumento", Function(f) CStr(f("CodigoSII")) = par.Value).First()
+            Dim uso As DataRow = Filas("EmpresaTipoDocumento", Function(f) Igual(f("EmpresaId"), idEmpresa) AndAlso Igual(f("TipoDocumentoId"), CLng(tipo("Id")))).FirstOrDefault()
+            If uso Is Nothing AndAlso estado = 1 Then
+                Datos.Tables("EmpresaTipoDocumento").Rows.Add(idEmpresa, tipo("Id"), 1, "ESTANDAR")
+                c.Cambio("EmpresaTipoDocumento " & idEmpresa & " " & par.Value & " Estado=1")
+            ElseIf uso IsNot Nothing AndAlso CLng(uso("Estado")) <> estado Then
+                uso("Estado") = estado
+                c.Cambio("EmpresaTipoDocumento " & idEmpresa & " " & par.Value & " Estado=" & estado)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Saves the additional-tax flag, the sender e-mails, the DTE resolution and, with @tieneResolucionBoleta, the boleta one.</summary>
+    Public Sub spdte_Empresa_ModificarDatosEspecificos(ByVal c As Llamada)
+        Dim idEmpresa As Long = c.Num("@idEmpresa")
+        Dim empresa As DataRow = Filas("Empresa", Function(f) Igual(f("Id"), idEmpresa)).First()
+        empresa("InfoDocImpuestosEspecificos") = c.Num("@infoDocImpuestosEspecificos")
+        empresa("EmailOrigenEnvioClientes") = c.Txt("@emailOrigenEnvioClientes")
+        empresa("EmailOrigenEnvioProveedores") = c.Txt("@emailOrigenEnvioProveedores")
+        c.Cambio("Empresa " & idEmpresa & " InfoDocImpuestosEspecificos=" & c.Num("@infoDocImpuestosEspecificos") & " EmailOrigenEnvioClientes='" & c.Txt("@emailOrigenEnvioClientes") & "'")
+        GuardarResolucion(c, idEmpresa, 1, c.Num("@numeroDeResolucion"), c.P("@fechaResolucion"), c.P("@fechaAutorizacion"))
+        If c.Num("@tieneResolucionBoleta") = 1 Then
+            GuardarResolucion(c, idEmpresa, 2, c.Num("@numeroDeResolucionBoletas"), c.P("@fechaResolucionBoletas"), c.P("@fechaAutorizacionBoletas"))
+        End If
+    End Sub
+
+    Private Sub GuardarResolucion(ByVal c As Llamada, ByVal idEmpresa As Long, ByVal tipo As Integer, ByVal numero As Long, ByVal fechaResolucion As Object, ByVal fechaAutorizacion As Object)
+        Dim r As DataRow = Filas("Resolucion", Function(f) Igual(f("EmpresaId"), idEmpresa) AndAlso Igual(f("TipoResolucionId"), tipo)).FirstOrDefault()
+        If r Is Nothing Then r = Datos.Tables("Resolucion").Rows.Add(idEmpresa, tipo)
+        r("NumeroResolucion") = numero
+        r("FechaResolucion") = fechaResolucion
+        r("FechaAutorizacion") = fechaAutorizacion
+        c.Cambio("Resolucion " & idEmpresa & " tipo " & tipo & " numero " & numero & " " & CDate(fechaResolucion).ToString("dd/MM/yyyy") & " " & CDate(fechaAutorizacion).ToString("dd/MM/yyyy"))
+    End Sub
+
+    Public Sub spint_Empresa_ModificarSistemaNuevaInterfaz(ByVal c As Llamada)
+        Dim empresa As DataRow = Filas("Empresa", Function(f) Igual(f("Id"), c.Num("@idEmpresa"))).First()
+        empresa("Menu_Sistema_Nuevo") = c.Num("@usaNuevaInterfaz") = 1
+        c.Cambio("Empresa " & c.Num("@idEmpresa") & " Menu_Sistema_Nuevo=" & CStr(empresa("Menu_Sistema_Nuevo")))
+    End Sub
+
+    Private Function EsBoleta(ByVal tipoDocumentoId As Object) As Boolean
+        Dim codigo As String = CStr(Filas("TipoDocumento", Function(f) Igual(f("Id"), CLng(tipoDocumentoId))).First()("CodigoSII"))
+        Return codigo = "39" OrElse codigo = "41"
+    End Function
+
+    ''' <summary>The company's document types in use, other than boletas, get the print format with logo and information.</summary>
+    Public Sub spint_Empresa_AgregarFormatoLogo(ByVal c As Llamada)
+        For Each uso As DataRow In Filas("EmpresaTipoDocumento", Function(f) Igual(f("EmpresaId"), c.Num("@idEmpresa")) AndAlso Igual(f("Estado"), 1) AndAlso Not EsBoleta(f("TipoDocumentoId")))
+            uso("Formato") = "LOGO_CON_INFO"
+            c.Cambio("EmpresaTipoDocumento " & c.Num("@idEmpresa") & " tipo " & CStr(uso("TipoDocumentoId")) & " Formato=LOGO_CON_INFO")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Moves the company's boletas to the boleta format when it has its logo and is authorized to
+    ''' issue boletas (a boleta resolution and a boleta type in use); answers each case in words.
+    ''' </summary>
+    Public Sub spint_ActualizaFormatoDeDocumentoABoleta(ByVal c As Llamada)
+        Dim empresa As DataRow = Filas("Empresa", Function(f) Igual(f("Rut"), c.Num("@RutEmpresa"))).FirstOrDefault()
+        Dim resultado As String
+        If empresa Is Nothing Then
+            resultado = "No existe una empresa con el rut indicado."
+        ElseIf Not CBool(empresa("TieneLogo")) Then
+            resultado = "La empresa no tiene el logo cargado en el sistema factura electrónica."
+        Else
+            Dim boletas = Filas("EmpresaTipoDocumento", Function(f) Igual(f("EmpresaId"), CLng(empresa("Id"))) AndAlso Igual(f("Estado"), 1) AndAlso EsBoleta(f("TipoDocumentoId")))
+            If boletas.Count = 0 OrElse Not Filas("Resolucion", Function(f) Igual(f("EmpresaId"), CLng(empresa("Id"))) AndAlso Igual(f("TipoResolucionId"), 2)).Any() Then
+                resultado = "La empresa no está autorizada a emitir boletas."
+            Else
+                For Each uso As DataRow In boletas
+                    uso("Formato") = "BOLETA"
+                    c.Cambio("EmpresaTipoDocumento " & CStr(empresa("Id")) & " tipo " & CStr(uso("TipoDocumentoId")) & " Formato=BOLETA")
+                Next
+                resultado = "Formato de boleta habilitado para " & boletas.Count & " tipo(s) de documento."
+            End If
+        End If
+        c.Devolver(Salida("Resultado:String", {New Object() {resultado}}))
+    End Sub
+
 #End Region
 
 #Region "Perfilamiento (BD_ConnStringPerfilamiento)"
