@@ -1,6 +1,7 @@
 ' Part of the SQL Server stand-in (see Servidor.vb): the stored procedures that the program calls,
 ' each a public method of this class named after the procedure, working on the tables of Datos.
 Imports System.Linq
+Imports System.Xml.Linq
 Imports System.Reflection
 
 ''' <summary>One call: its parameters, the result sets it answers and what it changed.</summary>
@@ -253,6 +254,82 @@ Public Class Procedimientos
             End If
         End If
         c.Devolver(Salida("Resultado:String", {New Object() {resultado}}))
+    End Sub
+
+    ''' <summary>
+    ''' Answers the company's documents of that type and folio range in draft or rejected state; when
+    ''' there are none, voids the range and answers no result set.
+    ''' </summary>
+    Public Sub spdte_Empresa_AnularFolios(ByVal c As Llamada)
+        Dim idEmpresa As Long = c.Num("@idEmpresa")
+        Dim idTipo As Long = c.Num("@idTipoDeDocumento")
+        Dim desde As Long = c.Num("@folioInicial")
+        Dim hasta As Long = c.Num("@folioFinal")
+        Dim pendientes = Filas("DTE", Function(f) Igual(f("EmpresaId"), idEmpresa) AndAlso Igual(f("TipoDocumentoId"), idTipo) AndAlso
+            CLng(f("Folio")) >= desde AndAlso CLng(f("Folio")) <= hasta AndAlso (CStr(f("Estado")) = "BORRADOR" OrElse CStr(f("Estado")) = "RECHAZADO"))
+        If pendientes.Count > 0 Then
+            c.Devolver(Vista("DTE", pendientes, "id=Id", "descripcion=Estado", "folioDocumento=Folio"))
+        ElseIf Not Filas("FolioAnulado", Function(f) Igual(f("EmpresaId"), idEmpresa) AndAlso Igual(f("TipoDocumentoId"), idTipo) AndAlso Igual(f("FolioInicial"), desde) AndAlso Igual(f("FolioFinal"), hasta)).Any() Then
+            Datos.Tables("FolioAnulado").Rows.Add(idEmpresa, idTipo, desde, hasta, Date.Now)
+            c.Cambio("FolioAnulado " & idEmpresa & " tipo " & idTipo & " folios " & desde & "-" & hasta)
+        End If
+    End Sub
+
+    Public Sub spdte_DTE_EliminarPorId(ByVal c As Llamada)
+        For Each f As DataRow In Filas("DTE", Function(d) Igual(d("Id"), c.Num("@llng_id")) AndAlso Igual(d("EmpresaId"), c.Num("@llng_empresaId")))
+            c.Cambio("DTE " & CStr(f("Id")) & " folio " & CStr(f("Folio")) & " eliminado")
+            f.Delete()
+        Next
+        Datos.Tables("DTE").AcceptChanges()
+    End Sub
+
+    ''' <summary>
+    ''' The company's received documents in @estadoId: by date range when @tipoDeDocumentoId is 0,
+    ''' else by type and folio range.
+    ''' </summary>
+    Public Sub spint_DocumentoRecibidoBuscarDocumentosPorEstado(ByVal c As Llamada)
+        Dim idTipo As Long = c.Num("@tipoDeDocumentoId")
+        Dim documentos As New List(Of Object())
+        For Each d As DataRow In Filas("DocumentoRecibido", Function(f) Igual(f("EmpresaId"), c.Num("@empresaId")) AndAlso Igual(f("EstadoId"), c.Num("@estadoId")) AndAlso
+                If(idTipo = 0, CDate(f("Fecha")) >= CDate(c.P("@fechaInicial")) AndAlso CDate(f("Fecha")) <= CDate(c.P("@fechaFinal")),
+                   Igual(f("TipoDocumentoId"), idTipo) AndAlso CLng(f("Folio")) >= c.Num("@folioInicial") AndAlso CLng(f("Folio")) <= c.Num("@folioFinal")))
+            Dim tipo As DataRow = Filas("TipoDocumento", Function(f) Igual(f("Id"), CLng(d("TipoDocumentoId")))).First()
+            documentos.Add(New Object() {d("Id"), d("Folio"), tipo("Descripcion"), d("Periodo"), d("Año"), d("Glosa"), d("RazonSocialEmisor"), d("Neto"), d("Iva"), d("Exento"), d("Total")})
+        Next
+        c.Devolver(Salida("Id:Int64 Folio:Int64 Tipo_Documento:String Periodo:String Año:Int32 Glosa:String RazonSocialEmisor:String Neto:Int64 Iva:Int64 Exento:Int64 Total:Int64", documentos))
+    End Sub
+
+    ''' <summary>@documentos is &lt;DocumentoRecibido&gt;&lt;Documento Id="5" /&gt;...&lt;/DocumentoRecibido&gt;.</summary>
+    Public Sub spint_DocumentoRecibidoCambiarEstadoDeDocumentos(ByVal c As Llamada)
+        Dim xml As XElement = XElement.Parse(c.Txt("@documentos"))
+        For Each documento As XElement In xml.Elements("Documento")
+            For Each f As DataRow In Filas("DocumentoRecibido", Function(d) Igual(d("Id"), CLng(documento.Attribute("Id").Value)))
+                f("EstadoId") = c.Num("@estadoId")
+                c.Cambio("DocumentoRecibido " & CStr(f("Id")) & " EstadoId=" & c.Num("@estadoId"))
+            Next
+        Next
+    End Sub
+
+    ''' <summary>One folio-consumption record for each day of the range that has none, pending until sent.</summary>
+    Public Sub spint_RcofGenerarPorRango(ByVal c As Llamada)
+        Dim tabla As DataTable = Datos.Tables("ConsumoFolio")
+        Dim dia As Date = CDate(c.P("@FechaAProcesarDesde")).Date
+        While dia <= CDate(c.P("@FechaAProcesarHasta")).Date
+            Dim fecha As Date = dia
+            If Not Filas("ConsumoFolio", Function(f) Igual(f("EmpresaId"), c.Num("@EmpresaId")) AndAlso CDate(f("FechaConsumo")) = fecha).Any() Then
+                Dim id As Long = If(tabla.Rows.Count = 0, 1, tabla.Rows.Cast(Of DataRow)().Max(Function(f) CLng(f("Id"))) + 1)
+                tabla.Rows.Add(id, c.Num("@EmpresaId"), fecha, Date.Now, 1, DBNull.Value, "PENDIENTE")
+                c.Cambio("ConsumoFolio " & c.Num("@EmpresaId") & " " & fecha.ToString("dd/MM/yyyy") & " PENDIENTE")
+            End If
+            dia = dia.AddDays(1)
+        End While
+    End Sub
+
+    Public Sub spint_ConsumoFolioObtenerPorFiltros(ByVal c As Llamada)
+        c.Devolver(Vista("ConsumoFolio", Filas("ConsumoFolio", Function(f) Igual(f("EmpresaId"), c.Num("@EmpresaId")) AndAlso
+            CDate(f("FechaConsumo")) >= CDate(c.P("@FechaAProcesarDesde")) AndAlso CDate(f("FechaConsumo")) <= CDate(c.P("@FechaAProcesarHasta")) AndAlso
+            (c.Num("@SoloSinProcesar") = 0 OrElse CStr(f("Estado")) = "PENDIENTE")).OrderBy(Function(f) CDate(f("FechaConsumo"))),
+            "FechaRegistro", "FechaConsumo", "Secuencia", "NumEnvio", "Estado"))
     End Sub
 
 #End Region
