@@ -332,6 +332,50 @@ Public Class Procedimientos
             "FechaRegistro", "FechaConsumo", "Secuencia", "NumEnvio", "Estado"))
     End Sub
 
+    ''' <summary>Links a staff member to a company; @llng_id 0 adds a new one.</summary>
+    Public Sub spdte_Funcionario_Guardar(ByVal c As Llamada)
+        Dim tabla As DataTable = Datos.Tables("Funcionario")
+        Dim f As DataRow = Filas("Funcionario", Function(d) c.Num("@llng_id") <> 0 AndAlso Igual(d("Id"), c.Num("@llng_id"))).FirstOrDefault()
+        If f Is Nothing Then
+            f = tabla.Rows.Add(If(tabla.Rows.Count = 0, 1, tabla.Rows.Cast(Of DataRow)().Max(Function(d) CLng(d("Id"))) + 1))
+        End If
+        f("EmpresaId") = c.Num("@llng_idEmpresa")
+        f("Usuario_ID") = c.Num("@llng_UsuarioID")
+        f("Rut") = c.Num("@llng_rut")
+        f("DvRut") = c.Txt("@lstr_DvRut")
+        f("Nombre") = c.Txt("@lstr_Nombre")
+        f("PuedeFirmar") = c.Num("@lbln_PuedeFIrmar") = 1
+        c.Cambio("Funcionario " & CStr(f("Id")) & " empresa " & c.Num("@llng_idEmpresa") & " usuario " & c.Num("@llng_UsuarioID") & " '" & c.Txt("@lstr_Nombre") & "'")
+    End Sub
+
+    Public Sub spdte_Funcionario_ObtenerPorIdPerfilamientoEmpresa(ByVal c As Llamada)
+        c.Devolver(Vista("Funcionario", Filas("Funcionario", Function(f) Igual(f("Usuario_ID"), c.Num("@llng_UsuarioID")) AndAlso Igual(f("EmpresaId"), c.Num("@llng_EmpresaId")))))
+    End Sub
+
+#End Region
+
+#Region "Enrolamiento (BD_ConnStringEnrolamiento)"
+
+    Private Sub CambiarPaso(ByVal c As Llamada, ByVal paso As String)
+        Dim rut As String = c.Txt("@RutEmpresa")
+        Dim f As DataRow = Filas("Enrolamiento", Function(d) String.Equals(CStr(d("RutEmpresa")), rut, StringComparison.OrdinalIgnoreCase)).FirstOrDefault()
+        If f Is Nothing Then Throw New ApplicationException("No existe un proceso de enrolamiento para la empresa " & rut & ".")
+        c.Cambio("Enrolamiento " & rut & " Paso " & CStr(f("Paso")) & " -> " & paso)
+        f("Paso") = paso
+    End Sub
+
+    Public Sub spenr_FinalizarProceso(ByVal c As Llamada)
+        CambiarPaso(c, "FINALIZADO")
+    End Sub
+
+    Public Sub spenr_RetrocederParaCertificado(ByVal c As Llamada)
+        CambiarPaso(c, "CARGA_CERTIFICADO")
+    End Sub
+
+    Public Sub spenr_RetrocederParaCedula(ByVal c As Llamada)
+        CambiarPaso(c, "CARGA_CEDULA")
+    End Sub
+
 #End Region
 
 #Region "Perfilamiento (BD_ConnStringPerfilamiento)"
@@ -364,6 +408,56 @@ Public Class Procedimientos
             sistemas.Add(New Object() {tipo("Codigo"), s("Numero_Serie"), s("Tipo_De_Sistema_Computacional_Id"), s("Sistema_Computacional_Id")})
         Next
         c.Devolver(Salida("Codigo_Tipo_Sistema:String Numero_Serie:Int32 Tipo_De_Sistema_Computacional_Id:Int32 Sistema_Computacional_Id:Int32", sistemas))
+    End Sub
+
+    ''' <summary>Activates the client's electronic-invoice systems (type 17).</summary>
+    Public Sub spper_HabilitarSistemaFacturaElectronica(ByVal c As Llamada)
+        Dim cli As DataRow = Cliente(c.Num("@lint_Rut"))
+        If cli Is Nothing Then Throw New ApplicationException("No existe un cliente con rut " & c.Num("@lint_Rut") & ".")
+        For Each s As DataRow In Filas("SistemaGlobal", Function(f) Igual(f("ClienteId"), CLng(cli("Id"))) AndAlso Igual(f("Tipo_De_Sistema_Computacional_Id"), 17) AndAlso Not CBool(f("Activo")))
+            s("Activo") = True
+            c.Cambio("SistemaGlobal " & CStr(s("Sistema_Computacional_Id")) & " Activo=True")
+        Next
+    End Sub
+
+    Public Sub spper_UsuarioObtenerIdPorRut(ByVal c As Llamada)
+        c.Devolver(Vista("Usuario", Filas("Usuario", Function(f) Igual(f("Rut"), c.Num("@rutUsuario"))), "Id"))
+    End Sub
+
+    Public Sub spper_UsuarioObtenerPorId(ByVal c As Llamada)
+        c.Devolver(Vista("Usuario", Filas("Usuario", Function(f) Igual(f("Id"), c.Num("@llng_UsuarioID")))))
+    End Sub
+
+    Public Sub spper_ClienteObtenerGruposUsuarios(ByVal c As Llamada)
+        c.Devolver(Vista("GrupoUsuario", Filas("GrupoUsuario", Function(f) Igual(f("ClienteId"), c.Num("@llng_ClienteID")))))
+    End Sub
+
+    Public Sub spper_UsuarioBorrarGrupoUsuario(ByVal c As Llamada)
+        For Each f As DataRow In Filas("UsuarioGrupo", Function(d) Igual(d("UsuarioId"), c.Num("@llng_UsuarioID")) AndAlso Igual(d("GrupoId"), c.Num("@llng_GrupoID")))
+            f.Delete()
+            c.Cambio("UsuarioGrupo " & c.Num("@llng_UsuarioID") & " grupo " & c.Num("@llng_GrupoID") & " borrado")
+        Next
+        Datos.Tables("UsuarioGrupo").AcceptChanges()
+    End Sub
+
+    Public Sub spper_UsuarioAgregarGrupoUsuario(ByVal c As Llamada)
+        Datos.Tables("UsuarioGrupo").Rows.Add(c.Num("@llng_UsuarioID"), c.Num("@llng_GrupoID"))
+        c.Cambio("UsuarioGrupo " & c.Num("@llng_UsuarioID") & " grupo " & c.Num("@llng_GrupoID") & " agregado")
+    End Sub
+
+    ''' <summary>Adds a user to the client's users, registering the user first when the rut is new.</summary>
+    Public Sub spper_UsuarioAgregar(ByVal c As Llamada)
+        Dim usuarios As DataTable = Datos.Tables("Usuario")
+        Dim u As DataRow = Filas("Usuario", Function(f) Igual(f("Rut"), c.Num("@llng_Rut"))).FirstOrDefault()
+        If u Is Nothing Then
+            u = usuarios.Rows.Add(usuarios.Rows.Cast(Of DataRow)().Max(Function(f) CLng(f("Id"))) + 1, c.Num("@llng_Rut"), c.Txt("@lstr_DvRut"),
+                c.Txt("@lstr_APaterno"), c.Txt("@lstr_AMaterno"), c.Txt("@lstr_Nombres"), c.Txt("@lstr_Email"), c.Txt("@lstr_Sexo"), c.Num("@lbln_Acceso"))
+            c.Cambio("Usuario " & CStr(u("Id")) & " rut " & c.Num("@llng_Rut"))
+        End If
+        If Not Filas("ClienteUsuario", Function(f) Igual(f("ClienteId"), c.Num("@llng_ClienteID")) AndAlso Igual(f("UsuarioId"), CLng(u("Id")))).Any() Then
+            Datos.Tables("ClienteUsuario").Rows.Add(c.Num("@llng_ClienteID"), u("Id"))
+            c.Cambio("ClienteUsuario " & c.Num("@llng_ClienteID") & " usuario " & CStr(u("Id")))
+        End If
     End Sub
 
 #End Region
