@@ -460,6 +460,64 @@ Public Class Procedimientos
         End If
     End Sub
 
+    Private Const PREFIJO_GRUPO_ESPECIAL As String = "PERFIL ESPECIAL "
+
+    ''' <summary>The client's special-profile group of a system, serial and profile; Nothing when it has none.</summary>
+    Private Function GrupoEspecial(ByVal idCliente As Long, ByVal tipo As Long, ByVal serie As Long, ByVal perfil As String) As DataRow
+        Return Filas("GrupoUsuario", Function(f) Igual(f("ClienteId"), idCliente) AndAlso Igual(f("TipoSistema_Id"), tipo) AndAlso
+            Igual(f("Numero_Serie"), serie) AndAlso CStr(f("Descripcion")) = PREFIJO_GRUPO_ESPECIAL & perfil).FirstOrDefault()
+    End Function
+
+    Private Function ClienteObligatorio(ByVal rut As Long) As Long
+        Dim cli As DataRow = Cliente(rut)
+        If cli Is Nothing Then Throw New ApplicationException("No existe un cliente con rut " & rut & ".")
+        Return CLng(cli("Id"))
+    End Function
+
+    ''' <summary>The accounting subjects of the client's system and serial that its special-profile group of @llng_perfil does not hold yet.</summary>
+    Public Sub spint_ObtenerSujetosContablesSinPerfilEspecial(ByVal c As Llamada)
+        Dim cli As DataRow = Cliente(c.Num("@llng_rutcliente"))
+        Dim idCliente As Long = If(cli Is Nothing, 0, CLng(cli("Id")))
+        Dim grupo As DataRow = GrupoEspecial(idCliente, c.Num("@llng_tiposistema"), c.Num("@llng_serie"), c.Txt("@llng_perfil"))
+        Dim conPerfil = Filas("GrupoSujeto", Function(f) grupo IsNot Nothing AndAlso Igual(f("GrupoId"), CLng(grupo("Id")))).Select(Function(f) CStr(f("Codigo"))).ToList()
+        c.Devolver(Vista("SujetoContable", Filas("SujetoContable", Function(f) Igual(f("ClienteId"), idCliente) AndAlso Igual(f("Tipo_De_Sistema_Computacional_Id"), c.Num("@llng_tiposistema")) AndAlso
+            Igual(f("Numero_Serie"), c.Num("@llng_serie")) AndAlso Not conPerfil.Contains(CStr(f("Codigo")))), "Codigo", "Descripcion"))
+    End Sub
+
+    ''' <summary>Creates (or completes) the client's special-profile user group over the subjects in @codigos ("a||b").</summary>
+    Public Sub spint_CrearGrupoDeUsuarioPerfilEspecial(ByVal c As Llamada)
+        Dim idCliente As Long = ClienteObligatorio(c.Num("@rutCliente"))
+        Dim grupos As DataTable = Datos.Tables("GrupoUsuario")
+        Dim grupo As DataRow = GrupoEspecial(idCliente, c.Num("@idTipoSistema"), c.Num("@serie"), c.Txt("@perfil"))
+        If grupo Is Nothing Then
+            grupo = grupos.Rows.Add(grupos.Rows.Cast(Of DataRow)().Max(Function(f) CLng(f("Id"))) + 1, idCliente, c.Num("@idTipoSistema"), c.Num("@serie"), PREFIJO_GRUPO_ESPECIAL & c.Txt("@perfil"))
+            c.Cambio("GrupoUsuario " & CStr(grupo("Id")) & " '" & CStr(grupo("Descripcion")) & "'")
+        End If
+        For Each codigo As String In c.Txt("@codigos").Split(New String() {"||"}, StringSplitOptions.RemoveEmptyEntries)
+            Datos.Tables("GrupoSujeto").Rows.Add(grupo("Id"), codigo)
+            c.Cambio("GrupoSujeto " & CStr(grupo("Id")) & " '" & codigo & "'")
+        Next
+    End Sub
+
+    Private Sub CrearPerfilEspecial(ByVal c As Llamada, ByVal codigos As Object)
+        Dim idCliente As Long = ClienteObligatorio(c.Num("@rutCliente"))
+        If GrupoEspecial(idCliente, c.Num("@idTipoSistema"), c.Num("@serie"), c.Txt("@perfil")) Is Nothing Then
+            Throw New ApplicationException("El cliente no tiene grupo de perfil especial " & c.Txt("@perfil") & ".")
+        End If
+        Datos.Tables("PerfilEspecial").Rows.Add(idCliente, c.Num("@idTipoSistema"), c.Num("@serie"), c.Txt("@perfil"), codigos)
+        c.Cambio("PerfilEspecial " & idCliente & " tipo " & c.Num("@idTipoSistema") & " serie " & c.Num("@serie") & " '" & c.Txt("@perfil") & "'")
+    End Sub
+
+    ''' <summary>The special profile over the subjects in @codigos.</summary>
+    Public Sub spint_CrearPerfilEspecial(ByVal c As Llamada)
+        CrearPerfilEspecial(c, c.Txt("@codigos"))
+    End Sub
+
+    ''' <summary>The special profile of a system that takes it over its whole group, without codes.</summary>
+    Public Sub spint_CrearPerfilEspecialCirrus(ByVal c As Llamada)
+        CrearPerfilEspecial(c, DBNull.Value)
+    End Sub
+
 #End Region
 
 End Class
