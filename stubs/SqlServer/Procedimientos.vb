@@ -54,6 +54,7 @@ Public Class Procedimientos
         Dim linea As String = rpc.Procedimiento & " " & String.Join(" ", rpc.Orden.Select(Function(n) n & "=" & Mostrar(rpc.Parametros(n))))
         Try
             Dim metodo As MethodInfo = GetType(Procedimientos).GetMethod(rpc.Procedimiento, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase Or BindingFlags.DeclaredOnly)
+            ' Only the procedures answer: their names (spdte_..., spper_...) hold an underscore, the other public members' do not.
             If metodo Is Nothing OrElse Not rpc.Procedimiento.Contains("_") Then
                 Throw New ApplicationException("Could not find stored procedure '" & rpc.Procedimiento & "'.")
             End If
@@ -121,8 +122,20 @@ Public Class Procedimientos
         Return valor IsNot DBNull.Value AndAlso CLng(valor) = numero
     End Function
 
+    ''' <summary>The next free Id of a table.</summary>
+    Private Function SiguienteId(ByVal tabla As String) As Long
+        Dim filas = Datos.Tables(tabla).Rows.Cast(Of DataRow)()
+        Return If(filas.Any(), filas.Max(Function(f) CLng(f("Id"))) + 1, 1)
+    End Function
+
     Private Function Cliente(ByVal rut As Long) As DataRow
         Return Filas("Cliente", Function(f) Igual(f("Rut"), rut)).FirstOrDefault()
+    End Function
+
+    Private Function ClienteObligatorio(ByVal rut As Long) As Long
+        Dim cli As DataRow = Cliente(rut)
+        If cli Is Nothing Then Throw New ApplicationException("No existe un cliente con rut " & rut & ".")
+        Return CLng(cli("Id"))
     End Function
 
 #End Region
@@ -317,8 +330,7 @@ Public Class Procedimientos
         While dia <= CDate(c.P("@FechaAProcesarHasta")).Date
             Dim fecha As Date = dia
             If Not Filas("ConsumoFolio", Function(f) Igual(f("EmpresaId"), c.Num("@EmpresaId")) AndAlso CDate(f("FechaConsumo")) = fecha).Any() Then
-                Dim id As Long = If(tabla.Rows.Count = 0, 1, tabla.Rows.Cast(Of DataRow)().Max(Function(f) CLng(f("Id"))) + 1)
-                tabla.Rows.Add(id, c.Num("@EmpresaId"), fecha, Date.Now, 1, DBNull.Value, "PENDIENTE")
+                tabla.Rows.Add(SiguienteId("ConsumoFolio"), c.Num("@EmpresaId"), fecha, Date.Now, 1, DBNull.Value, "PENDIENTE")
                 c.Cambio("ConsumoFolio " & c.Num("@EmpresaId") & " " & fecha.ToString("dd/MM/yyyy") & " PENDIENTE")
             End If
             dia = dia.AddDays(1)
@@ -337,7 +349,7 @@ Public Class Procedimientos
         Dim tabla As DataTable = Datos.Tables("Funcionario")
         Dim f As DataRow = Filas("Funcionario", Function(d) c.Num("@llng_id") <> 0 AndAlso Igual(d("Id"), c.Num("@llng_id"))).FirstOrDefault()
         If f Is Nothing Then
-            f = tabla.Rows.Add(If(tabla.Rows.Count = 0, 1, tabla.Rows.Cast(Of DataRow)().Max(Function(d) CLng(d("Id"))) + 1))
+            f = tabla.Rows.Add(SiguienteId("Funcionario"))
         End If
         f("EmpresaId") = c.Num("@llng_idEmpresa")
         f("Usuario_ID") = c.Num("@llng_UsuarioID")
@@ -412,9 +424,8 @@ Public Class Procedimientos
 
     ''' <summary>Activates the client's electronic-invoice systems (type 17).</summary>
     Public Sub spper_HabilitarSistemaFacturaElectronica(ByVal c As Llamada)
-        Dim cli As DataRow = Cliente(c.Num("@lint_Rut"))
-        If cli Is Nothing Then Throw New ApplicationException("No existe un cliente con rut " & c.Num("@lint_Rut") & ".")
-        For Each s As DataRow In Filas("SistemaGlobal", Function(f) Igual(f("ClienteId"), CLng(cli("Id"))) AndAlso Igual(f("Tipo_De_Sistema_Computacional_Id"), 17) AndAlso Not CBool(f("Activo")))
+        Dim idCliente As Long = ClienteObligatorio(c.Num("@lint_Rut"))
+        For Each s As DataRow In Filas("SistemaGlobal", Function(f) Igual(f("ClienteId"), idCliente) AndAlso Igual(f("Tipo_De_Sistema_Computacional_Id"), 17) AndAlso Not CBool(f("Activo")))
             s("Activo") = True
             c.Cambio("SistemaGlobal " & CStr(s("Sistema_Computacional_Id")) & " Activo=True")
         Next
@@ -450,7 +461,7 @@ Public Class Procedimientos
         Dim usuarios As DataTable = Datos.Tables("Usuario")
         Dim u As DataRow = Filas("Usuario", Function(f) Igual(f("Rut"), c.Num("@llng_Rut"))).FirstOrDefault()
         If u Is Nothing Then
-            u = usuarios.Rows.Add(usuarios.Rows.Cast(Of DataRow)().Max(Function(f) CLng(f("Id"))) + 1, c.Num("@llng_Rut"), c.Txt("@lstr_DvRut"),
+            u = usuarios.Rows.Add(SiguienteId("Usuario"), c.Num("@llng_Rut"), c.Txt("@lstr_DvRut"),
                 c.Txt("@lstr_APaterno"), c.Txt("@lstr_AMaterno"), c.Txt("@lstr_Nombres"), c.Txt("@lstr_Email"), c.Txt("@lstr_Sexo"), c.Num("@lbln_Acceso"))
             c.Cambio("Usuario " & CStr(u("Id")) & " rut " & c.Num("@llng_Rut"))
         End If
@@ -466,12 +477,6 @@ Public Class Procedimientos
     Private Function GrupoEspecial(ByVal idCliente As Long, ByVal tipo As Long, ByVal serie As Long, ByVal perfil As String) As DataRow
         Return Filas("GrupoUsuario", Function(f) Igual(f("ClienteId"), idCliente) AndAlso Igual(f("TipoSistema_Id"), tipo) AndAlso
             Igual(f("Numero_Serie"), serie) AndAlso CStr(f("Descripcion")) = PREFIJO_GRUPO_ESPECIAL & perfil).FirstOrDefault()
-    End Function
-
-    Private Function ClienteObligatorio(ByVal rut As Long) As Long
-        Dim cli As DataRow = Cliente(rut)
-        If cli Is Nothing Then Throw New ApplicationException("No existe un cliente con rut " & rut & ".")
-        Return CLng(cli("Id"))
     End Function
 
     ''' <summary>The accounting subjects of the client's system and serial that its special-profile group of @llng_perfil does not hold yet.</summary>
@@ -490,7 +495,7 @@ Public Class Procedimientos
         Dim grupos As DataTable = Datos.Tables("GrupoUsuario")
         Dim grupo As DataRow = GrupoEspecial(idCliente, c.Num("@idTipoSistema"), c.Num("@serie"), c.Txt("@perfil"))
         If grupo Is Nothing Then
-            grupo = grupos.Rows.Add(grupos.Rows.Cast(Of DataRow)().Max(Function(f) CLng(f("Id"))) + 1, idCliente, c.Num("@idTipoSistema"), c.Num("@serie"), PREFIJO_GRUPO_ESPECIAL & c.Txt("@perfil"))
+            grupo = grupos.Rows.Add(SiguienteId("GrupoUsuario"), idCliente, c.Num("@idTipoSistema"), c.Num("@serie"), PREFIJO_GRUPO_ESPECIAL & c.Txt("@perfil"))
             c.Cambio("GrupoUsuario " & CStr(grupo("Id")) & " '" & CStr(grupo("Descripcion")) & "'")
         End If
         For Each codigo As String In c.Txt("@codigos").Split(New String() {"||"}, StringSplitOptions.RemoveEmptyEntries)

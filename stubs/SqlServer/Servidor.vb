@@ -54,10 +54,6 @@ Public Class Servidor
         hilo.Start()
     End Sub
 
-    Public Sub Detener()
-        _escucha.Stop()
-    End Sub
-
     Private Sub Aceptar()
         Try
             Do
@@ -259,14 +255,14 @@ Public Class Tds
     End Sub
 
     Private Sub Valor(ByVal tipo As Type, ByVal v As Object)
-        Dim nulo As Boolean = v Is DBNull.Value
-        Select Case Type.GetTypeCode(tipo)
-            Case TypeCode.Boolean, TypeCode.Int16, TypeCode.Int32, TypeCode.Int64, TypeCode.DateTime
-                If nulo Then
-                    _w.Write(CByte(0))
-                    Return
-                End If
-        End Select
+        If v Is DBNull.Value Then
+            ' A null number, bit or date is length 0; a null text (every other type) is length 0xFFFF.
+            Select Case Type.GetTypeCode(tipo)
+                Case TypeCode.Boolean, TypeCode.Int16, TypeCode.Int32, TypeCode.Int64, TypeCode.DateTime : _w.Write(CByte(0))
+                Case Else : _w.Write(UShort.MaxValue)
+            End Select
+            Return
+        End If
         Select Case Type.GetTypeCode(tipo)
             Case TypeCode.Boolean : _w.Write(CByte(1)) : _w.Write(CBool(v))
             Case TypeCode.Int16 : _w.Write(CByte(2)) : _w.Write(CShort(v))
@@ -278,13 +274,9 @@ Public Class Tds
                 _w.Write(CInt((d.Date - New Date(1900, 1, 1)).TotalDays))
                 _w.Write(CUInt(Math.Round(d.TimeOfDay.TotalMilliseconds * 0.3)))
             Case Else
-                If nulo Then
-                    _w.Write(UShort.MaxValue)
-                Else
-                    Dim b As Byte() = Encoding.Unicode.GetBytes(CStr(v))
-                    _w.Write(CUShort(b.Length))
-                    _w.Write(b)
-                End If
+                Dim b As Byte() = Encoding.Unicode.GetBytes(CStr(v))
+                _w.Write(CUShort(b.Length))
+                _w.Write(b)
         End Select
     End Sub
 End Class
@@ -337,10 +329,9 @@ Public Class LectorRpc
             Case &H26, &H68, &H6F
                 _p += 1
                 Dim n As Integer = _d(_p)
-                _p += 1
-                _p += n
+                Dim i As Integer = _p + 1
+                _p = i + n
                 If n = 0 Then Return Nothing
-                Dim i As Integer = _p - n
                 If tipo = &H68 Then Return _d(i) <> 0
                 If tipo = &H6F Then
                     If n = 4 Then Return New Date(1900, 1, 1).AddDays(BitConverter.ToUInt16(_d, i)).AddMinutes(BitConverter.ToUInt16(_d, i + 2))
