@@ -419,7 +419,8 @@ Public Class Empresa
 
     ''' <summary>
     ''' TipoResolucionId 1 is the DTE resolution, and any other value is taken as boleta. With
-    ''' several rows of one type, the last row wins. The Tiene flags are only ever set to True here.
+    ''' several rows of one type, the last row wins. The Tiene flags are cleared first, then set to
+    ''' True for each type that has a row.
     ''' </summary>
     Public Sub ObtenerResoluciones()
         Dim dsResoluciones As DataSet
@@ -429,6 +430,8 @@ Public Class Empresa
         ' loaded earlier.
         _resolucionBoleta.FechaAutorizacion = Nothing
         _resolucionBoleta.FechaResolucion = Nothing
+        _tieneResolucionesDTE = False
+        _tieneResolucionesBoletas = False
 
         For Each dr As DataRow In dsResoluciones.Tables(0).Rows
             If dr("TipoResolucionId") = 1 Then

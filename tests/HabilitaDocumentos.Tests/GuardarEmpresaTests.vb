@@ -5,9 +5,9 @@ Imports Xunit
 Public Class GuardarEmpresaTests
     Private ReadOnly _bd As New BaseDeDatos
 
-    ''' <summary>Buscar, as btnBuscar_Click loads the company.</summary>
-    Private Shared Function Buscar(ByVal rut As Integer, ByVal dv As String) As Empresa
-        Dim empresa As New Empresa
+    ''' <summary>Buscar, as btnBuscar_Click loads the company into the form's one Empresa.</summary>
+    Private Shared Function Buscar(ByVal rut As Integer, ByVal dv As String, Optional ByVal empresa As Empresa = Nothing) As Empresa
+        If empresa Is Nothing Then empresa = New Empresa
         empresa.BuscarEmpresaPorRut(rut, dv)
         empresa.ObtenerTiposDeDocumentosUsadosPorEmpresa(empresa.Id)
         empresa.ObtenerResoluciones()
@@ -40,6 +40,14 @@ Public Class GuardarEmpresaTests
         Assert.Equal(95, guardada.ResolucionDTE.NumeroResolucion)
         Assert.Equal(Date.Today, guardada.ResolucionDTE.FechaAutorizacion)
         Assert.Equal(2, _bd.Tabla("Accion").Select("EmpresaId = 1").Length)
+    End Sub
+
+    <Fact>
+    Public Sub BuscarOtraEmpresa_NoConservaLaResolucionDeBoletaDeLaAnterior()
+        Dim empresa As Empresa = Buscar(76111111, "6", Buscar(78333333, "3"))
+
+        Assert.False(empresa.TieneResolucionesBoleta)
+        empresa.ActualizarInfoEmpresa()
     End Sub
 
     <Fact>
