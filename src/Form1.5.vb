@@ -213,17 +213,22 @@ Partial Public Class Form1
 
     Private Sub btnModificarHabBoleta_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnModificarHabBoleta.Click
         If txtRutEmpresa.Text <> "" Then
+            Try
+                If SeleccionarResolucionesBoletas() Then
 
-            If SeleccionarResolucionesBoletas() Then
+                    ' The flag is set on the object before ModificarInfoEmpresa runs in this handler.
+                    empresa.TieneResolucionesBoleta = True
+                    ModificarBoletasUsadasPorEmpresa()
+                    SeleccionarDocumentosHabilitados(empresa)
+                    LlenarComboTipoDeDocumentosUsados()
+                    ModificarInfoEmpresa()
+                    MsgBox("Los datos fueron modificados exitosamente.")
+                End If
 
-                ' The flag is set on the object before ModificarInfoEmpresa runs in this handler.
-                empresa.TieneResolucionesBoleta = True
-                ModificarBoletasUsadasPorEmpresa()
-                SeleccionarDocumentosHabilitados(empresa)
-                LlenarComboTipoDeDocumentosUsados()
-                ModificarInfoEmpresa()
-                MsgBox("Los datos fueron modificados exitosamente.")
-            End If
+            Catch vEx As Exception
+                MsgBox(vEx.Message)
+            End Try
+
         Else
             MsgBox("Rut Empresa no puede estar vacío")
         End If
@@ -249,9 +254,12 @@ Partial Public Class Form1
 
     Private Sub btnBuscarDocRechazados_Click(ByVal sender As System.Object, _
                                              ByVal e As System.EventArgs) Handles btnBuscarDocRechazados.Click
+        Try
+            BuscarDocumentosRecibidosRechazados()
 
-        BuscarDocumentosRecibidosRechazados()
-
+        Catch vEx As Exception
+            MsgBox(vEx.Message)
+        End Try
     End Sub
 
     Private Sub btnPasarABorradorRechazados_Click(ByVal sender As System.Object, _
