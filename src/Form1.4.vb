@@ -1115,7 +1115,7 @@ Partial Public Class Form1
         Me.DataGrid1.PreferredColumnWidth = 80
         Me.DataGrid1.Size = New System.Drawing.Size(952, 368)
         Me.DataGrid1.TabIndex = 2
-        Me.DataGrid1.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {Me.DataGridTableStyle1})
+        Me.DataGrid1.TableStyles.AddRange(New System.Windows.Forms.DataGridTableStyle() {New System.Windows.Forms.DataGridTableStyle})
         '
         'DataGridTextBoxColumn1
         '
