@@ -22,7 +22,7 @@ Public Class RUT
         Dim s As String
         Dim rutNumerico As Boolean
         Dim dv As String = ""
-        Dim rut As Integer
+        Dim rut As Long
 
         ' ------------------ Valida nulidad -------------------------------
         If r = Nothing Then
@@ -74,9 +74,8 @@ Public Class RUT
                     ' Es valido
                     rut = s
 
-                    ' With up to 11 characters, the number part can have 10 digits. Above
-                    ' 2147483647 the conversion just above throws OverflowException instead of
-                    ' returning False.
+                    ' With up to 11 characters, the number part can have 10 digits, so it is
+                    ' held in a Long and a number above the maximum returns False.
                     If rut >= RUT_MINIMO AndAlso rut <= RUT_MAXIMO Then
                         EsRUTValido = True
                     Else

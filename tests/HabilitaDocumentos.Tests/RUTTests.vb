@@ -20,6 +20,7 @@ Public Class RUTTests
     <InlineData("12.345.678-X")>
     <InlineData("000-0")>
     <InlineData("100000000-1")>
+    <InlineData("9.999.999.999-9")>
     Public Sub EsRUTValido_RechazaCortoLargoNoNumericoYFueraDeRango(ByVal texto As String)
         Assert.False(RUT.EsRUTValido(texto))
     End Sub
