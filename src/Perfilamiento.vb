@@ -415,7 +415,7 @@ Public Class Perfilamiento
                                                             For Each rowUsuarios As DataRow In dsUsuariosClientes.Tables(0).Rows
                                                                 ' Users whose Email contains CORREO are skipped.
                                                                 ' ToUpper makes the match case-insensitive.
-                                                                If InStr(1, rowUsuarios("Email").ToUpper, CORREO) = 0 Then
+                                                                If InStr(1, rowUsuarios("Email").ToString.ToUpper, CORREO) = 0 Then
 
                                                                     ' Only the first matching row is used when there are
                                                                     ' several.

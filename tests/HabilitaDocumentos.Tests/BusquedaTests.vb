@@ -56,6 +56,10 @@ Public Class BusquedaTests
         Assert.Equal(New Object() {"Comercial Los Andes SpA", "12345678", "Pérez Soto Juan", "Si", "Si"}, dt.Rows(0).ItemArray)
         Assert.Equal(New Object() {"", "13579246", "González Rojas María", "Si", "No"}, dt.Rows(1).ItemArray)
         Assert.Equal(0, Perfilamiento.UsuariosEstadoCertificado(76111111, True).Rows.Count)
+
+        ' A user without email is listed too.
+        _bd.Tabla("Usuario").Select("Id = 102")(0)("Email") = DBNull.Value
+        Assert.Equal(2, Perfilamiento.UsuariosEstadoCertificado(76111111, False).Rows.Count)
     End Sub
 
 End Class
