@@ -268,6 +268,7 @@ Public Class Perfilamiento
         For Each rowPerfilamiento As DataRow In dtSistemas.Rows
             ' Unselected rows are skipped entirely and cannot change Exito.
             If rowPerfilamiento("Seleccionar") = True Then
+                resultadoAgregarUsuario = 0
                 Dim dvSistemaComputacional As DataView
                 ' buscar sistemas globales de clientes no asignados
                 Dim dsSistemaComputacionalGlobales As DataSet = BuscarSistemasComputacionalesGlobales(_clienteId, CInt(rowPerfilamiento("Id")))
@@ -311,9 +312,8 @@ Public Class Perfilamiento
                         End If
                     End If
                 Next
-                ' Only the last DAL result is checked. resultadoAgregarUsuario starts at 0 and
-                ' carries over between systems, so a first selected system with no DAL call sets
-                ' Exito to 0.
+                ' Only the last DAL result is checked. resultadoAgregarUsuario starts at 0 for
+                ' each selected system, so any selected system with no DAL call sets Exito to 0.
                 If resultadoAgregarUsuario = 0 Then _exitoGlobal = 0
             End If
         Next

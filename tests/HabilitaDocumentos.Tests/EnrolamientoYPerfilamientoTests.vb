@@ -81,6 +81,16 @@ Public Class EnrolamientoYPerfilamientoTests
     End Sub
 
     <Fact>
+    Public Sub CrearPerfilamiento_TipoSinSistemasDelClienteTrasUnoPerfiladoNoEsExito()
+        Dim tabla As DataTable = Sistemas(76111111, 17)
+        tabla.Rows.Add(True, 42L, "BHE", "Tipo del que el cliente no tiene sistemas")
+        Dim perfilamientoUsuario As New Perfilamiento(76111111, 12345678)
+        perfilamientoUsuario.Perfilar(tabla)
+
+        Assert.Equal(0, perfilamientoUsuario.Exito)
+    End Sub
+
+    <Fact>
     Public Sub CrearPerfilamiento_SinSistemasSeleccionadosNoCambiaNada()
         Dim gruposAntes As Integer = _bd.Tabla("UsuarioGrupo").Rows.Count
         Dim perfilamientoUsuario As New Perfilamiento(76111111, 16987654)
