@@ -3,7 +3,7 @@ Imports Xunit
 
 ''' <summary>
 ''' Starts the SQL Server stand-in of stubs/ once, on the port that this project's App.config
-''' names, and gives each test class its data file afresh.
+''' names, and reloads its data file before each test, since xunit builds a class per test.
 ''' </summary>
 Public Class BaseDeDatos
     Private Shared _servidor As SqlServer.Servidor
