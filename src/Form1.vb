@@ -1,5 +1,11 @@
+Imports CertificadoDigital
 Imports System.ComponentModel
 Imports System.Data.SqlClient
+Imports System.Net.Mail
+Imports System.Runtime.InteropServices.Marshal
+Imports System.Security
+Imports System.Security.Cryptography
+Imports System.Security.Cryptography.X509Certificates
 
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
@@ -194,4 +200,9 @@ Partial Public Class Form1
         End If
         MyBase.Dispose(disposing)
     End Sub
+
+#Region " Código generado por el Diseñador de Windows Forms "
+
+#End Region
+
 End Class
