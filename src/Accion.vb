@@ -6,8 +6,8 @@ Public Class Accion
 #Region "Constantes"
 
     ''' <summary>
-    ''' Action descriptions passed to Util.RegistrarAccion. CambiarEstadoDocumentosRecibidos logs
-    ''' the last one, so editing its text changes new log entries.
+    ''' Action descriptions passed to Util.RegistrarAccion by DALEmpresa and DALDocumento, so
+    ''' editing a text changes new log entries.
     ''' </summary>
     Public Const MODIFICA_DTE_USADOS_POR_EMPRESA As String = "Modifica documentos usados por empresa (dte y boletas)"
     Public Const MODIFICA_INFO_EMPRESA As String = "Modifica información de empresa (usa impuestos, email origen cliente y proveedor, resoluciones)"

@@ -103,7 +103,7 @@ Public Class DALEmpresa
 
         Util.RegistrarAccion(idEmpresa, _
                              Usuario.ObtenerNombreDeUsuario, _
-                             "Modifica documentos usados por empresa (dte y boletas)")
+                             Accion.MODIFICA_DTE_USADOS_POR_EMPRESA)
     End Sub
 
     Public Shared Sub ActualizarInfoEmpresa(ByVal idEmpresa As Long, _
@@ -146,7 +146,7 @@ Public Class DALEmpresa
 
         Util.RegistrarAccion(idEmpresa, _
                              Usuario.ObtenerNombreDeUsuario, _
-                             "Modifica información de empresa (usa impuestos, email origen cliente y proveedor, resoluciones)")
+                             Accion.MODIFICA_INFO_EMPRESA)
     End Sub
 
     Public Shared Sub ActualizarNuevaInterfaz(ByVal idEmpresa As Long, _
@@ -171,7 +171,7 @@ Public Class DALEmpresa
 
         Util.RegistrarAccion(idEmpresa, _
                              Usuario.ObtenerNombreDeUsuario, _
-                             "Actualiza a nueva interfaz (nuevo menu)")
+                             Accion.ACTUALIZA_A_NUEVA_INTERFAZ)
     End Sub
 
     ''' <summary>
@@ -200,7 +200,7 @@ Public Class DALEmpresa
             If dsFolios.Tables.Count > 0 And dsFolios.Tables(0).Rows.Count > 0 Then
                 Util.RegistrarAccion(idEmpresa, _
                             Usuario.ObtenerNombreDeUsuario, _
-                            "Se espera confirmación de cliente para eliminar o no documentos rechazados o en borrador")
+                            Accion.CONFIRMACION_ELIMINACION_DOCUMENTOS_RECHAZADO_BORRADOR)
             End If
         Else
             ' This branch runs only when the first call returned no result set. The same command,
@@ -210,7 +210,7 @@ Public Class DALEmpresa
 
             Util.RegistrarAccion(idEmpresa, _
                                  Usuario.ObtenerNombreDeUsuario, _
-                                 "Anula rango de folios")
+                                 Accion.ANULAR_RANGO_DE_FOLIO)
         End If
 
         Return dsFolios
@@ -262,7 +262,7 @@ Public Class DALEmpresa
         ' Logged only after the format insert returns.
         Util.RegistrarAccion(idEmpresa, _
                               Usuario.ObtenerNombreDeUsuario, _
-                              "Agrega formato de logo")
+                              Accion.AGREGA_FORMATO_DE_LOGO)
     End Sub
 
     ''' <summary>
