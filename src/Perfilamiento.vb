@@ -162,8 +162,8 @@ Public Class Perfilamiento
 
 
     Public Shared Function BuscarClientePorRut(ByVal rutCliente As Integer) As DataSet
-        Dim dsUsuario As DataSet = DALPerfilamiento.BuscarClientePorRut(rutCliente)
-        Return dsUsuario
+        Dim dsCliente As DataSet = DALPerfilamiento.BuscarClientePorRut(rutCliente)
+        Return dsCliente
     End Function
 
 
@@ -344,10 +344,10 @@ Public Class Perfilamiento
     ''' </summary>
     Public Shared Function UsuariosEstadoCertificado(ByVal rutCliente As Integer, ByVal vacio As Boolean) As DataTable
 
-        Dim usuarioId As Integer
+        Dim clienteId As Integer
         Dim dsCliente As DataSet = BuscarClientePorRut(rutCliente)
         Dim dsSistemasCliente As DataSet
-        Dim dsFuncionarios As DataSet
+        Dim dsEmpresas As DataSet
         Dim dt As New DataTable
 
         ' Emp: company name on the first row of each company only. Cer: certificate present. Com:
@@ -375,15 +375,14 @@ Public Class Perfilamiento
         If Not vacio Then
             If dsCliente.Tables.Count <> 0 Then
                 If dsCliente.Tables(0).Rows.Count <> 0 Then
-                    ' Holds the client's Id from BuscarClientePorRut, despite the variable's name.
-                    usuarioId = CInt(dsCliente.Tables(0).Rows(0).Item("Id"))
+                    clienteId = CInt(dsCliente.Tables(0).Rows(0).Item("Id"))
                 End If
             End If
 
             ' An unknown client yields an empty table.
-            If usuarioId > 0 Then
+            If clienteId > 0 Then
 
-                dsSistemasCliente = DALPerfilamiento.BuscarSistemasComputacionalesGlobales(usuarioId, CODIGO_FACTURA)
+                dsSistemasCliente = DALPerfilamiento.BuscarSistemasComputacionalesGlobales(clienteId, CODIGO_FACTURA)
 
                 If dsCliente.Tables.Count <> 0 Then
                     If dsSistemasCliente.Tables(0).Rows.Count > 0 Then
@@ -393,15 +392,15 @@ Public Class Perfilamiento
                                 ' skipped.
                                 If rowSist("Fecha_Termino_Contrato") >= System.DateTime.Now Then
 
-                                    dsFuncionarios = DALEmpresa.BuscarEmpresaPorSistema(CInt(rowSist("Sistema_Computacional_Id")))
-                                    If dsFuncionarios.Tables.Count <> 0 Then
-                                        If dsFuncionarios.Tables(0).Rows.Count <> 0 Then
-                                            Dim empId As Integer = CInt(dsFuncionarios.Tables(0).Rows(0).Item("Id"))
-                                            Dim RazonSocial As String = CStr(dsFuncionarios.Tables(0).Rows(0).Item("RazonSocial"))
+                                    dsEmpresas = DALEmpresa.BuscarEmpresaPorSistema(CInt(rowSist("Sistema_Computacional_Id")))
+                                    If dsEmpresas.Tables.Count <> 0 Then
+                                        If dsEmpresas.Tables(0).Rows.Count <> 0 Then
+                                            Dim empId As Integer = CInt(dsEmpresas.Tables(0).Rows(0).Item("Id"))
+                                            Dim RazonSocial As String = CStr(dsEmpresas.Tables(0).Rows(0).Item("RazonSocial"))
                                             Dim dsRespFac As DataSet = DALEmpresa.BuscarFuncionarioPorIdEmpresa(empId)
                                             ' The client's users are loaded again for every
                                             ' company.
-                                            Dim dsUsuariosClientes As DataSet = DALPerfilamiento.BuscarUsuariosPorCliente(usuarioId)
+                                            Dim dsUsuariosClientes As DataSet = DALPerfilamiento.BuscarUsuariosPorCliente(clienteId)
 
                                             If dsRespFac.Tables.Count <> 0 Then
                                                 If dsRespFac.Tables(0).Rows.Count > 0 Then
