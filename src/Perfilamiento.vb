@@ -286,7 +286,7 @@ Public Class Perfilamiento
                         End If
                         ' Each pass removes and then re-adds the membership. Both results
                         ' overwrite resultadoAgregarUsuario, so only the addition's result can
-                        ' reach the check at 266.
+                        ' reach the check on Exito below.
                         resultadoAgregarUsuario = DALPerfilamiento.EliminarUsuarioDeGrupo(_funcionarioId, CInt(rowGrupos("Id")))
                         resultadoAgregarUsuario = DALPerfilamiento.AgregarUsuarioDeGrupo(_funcionarioId, CInt(rowGrupos("Id")))
                     Next
