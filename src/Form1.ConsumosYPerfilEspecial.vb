@@ -211,9 +211,9 @@ Partial Public Class Form1
         Try
             Dim Sistema = cmbSistemasContratados.SelectedValue
             Dim Perfil = cmbPerfiles.Text
-            ' The selected value holds group and system joined by "||". For example, "5||36" gives
-            ' group 5 and system 36.
-            Dim idGrupo = Split(Sistema, "||")(0)
+            ' The selected value holds series and system type joined by "||". For example,
+            ' "501||36" gives series 501 and system type 36.
+            Dim serie = Split(Sistema, "||")(0)
             Dim idSistema = Split(Sistema, "||")(1)
             Dim Empresas As Object
             Dim SeleccionoEmpresa As Object
@@ -235,16 +235,16 @@ Partial Public Class Form1
             Dim idPerfil As Object = 0
 
             Dim Perfilamiento As New Perfilamiento(empresa.Rut)
-            idPerfil = Perfilamiento.CrearGrupoDeUsuarioPerfilEspecial(empresa.Rut, Empresas, idSistema, idGrupo, Perfil)
+            idPerfil = Perfilamiento.CrearGrupoDeUsuarioPerfilEspecial(empresa.Rut, Empresas, idSistema, serie, Perfil)
             ' The special profile is created only after the user group comes back with a positive
             ' id.
             If idPerfil > 0 Then
                 ' These system ids go through creaPerfilEspecialCirrus, which is not given the
                 ' selected companies.
                 If idSistema = 36 Or idSistema = 42 Or idSistema = 43 Or idSistema = 44 Or idSistema = 45 Then
-                    idPerfil = Perfilamiento.creaPerfilEspecialCirrus(empresa.Rut, idSistema, idGrupo, Perfil)
+                    idPerfil = Perfilamiento.creaPerfilEspecialCirrus(empresa.Rut, idSistema, serie, Perfil)
                 Else
-                    idPerfil = Perfilamiento.creaPerfilEspecial(empresa.Rut, Empresas, idSistema, idGrupo, Perfil)
+                    idPerfil = Perfilamiento.creaPerfilEspecial(empresa.Rut, Empresas, idSistema, serie, Perfil)
                 End If
 
                 If idPerfil > 0 Then

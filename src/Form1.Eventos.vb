@@ -422,14 +422,14 @@ Partial Public Class Form1
     Private Sub BuscarEmpresasCandidatasPerfilEspecial()
         Dim res As Object
         Dim idsistema As Object
-        Dim idTipoUsuario As Object
-        ' SelectedValue holds "idTipoUsuario||idsistema". For example, "3||7" gives user type 3
-        ' and system 7.
+        Dim serie As Object
+        ' SelectedValue holds "serie||idsistema", as cargarInfoPerfilEspecial builds it. For
+        ' example, "501||13" gives series 501 and system type 13.
         Dim SISTEMA As Object = cmbSistemasContratados.SelectedValue()
-        idTipoUsuario = Split(SISTEMA, "||")(0)
+        serie = Split(SISTEMA, "||")(0)
         idsistema = Split(SISTEMA, "||")(1)
         ' The profile name sent is the combo text, one of the three names loaded in Form1_Load.
-        res = Perfilamiento.BuscarSujetosContablesSinGrupoPerfil(empresa.Rut, CType(idsistema, Integer), CType(idTipoUsuario, Integer), cmbPerfiles.Text)
+        res = Perfilamiento.BuscarSujetosContablesSinGrupoPerfil(empresa.Rut, CType(idsistema, Integer), CType(serie, Integer), cmbPerfiles.Text)
 
 
         LlenarGrillaSujetosContables(res)
