@@ -453,28 +453,28 @@ Public Class Empresa
     End Sub
 
     Public Sub AvanzarCliente(ByRef rut As Int32, ByRef dv As String)
-        Dim rutConPuntos As String
+        Dim rutConGuion As String
         ' The text has no dots: 12345678 and "5" give "12345678-5".
-        rutConPuntos = rut.ToString().Trim() + "-" + dv
+        rutConGuion = rut.ToString().Trim() + "-" + dv
 
         ' Enrolment is finished before factura electronica is enabled. The second call takes the
         ' bare number, not the "rut-dv" text.
-        DALEmpresa.FinalizaEnrolamiento(rutConPuntos)
+        DALEmpresa.FinalizaEnrolamiento(rutConGuion)
         DALEmpresa.HabilitaFacturaElectronica(rut)
     End Sub
 
     Public Sub RetrocederClienteCertificado(ByRef rut As Int32, ByRef dv As String)
-        Dim rutConPuntos As String
-        rutConPuntos = rut.ToString().Trim() + "-" + dv
+        Dim rutConGuion As String
+        rutConGuion = rut.ToString().Trim() + "-" + dv
 
-        DALEmpresa.RetrocedeParaCertificado(rutConPuntos)
+        DALEmpresa.RetrocedeParaCertificado(rutConGuion)
     End Sub
 
     Public Sub RetrocederClienteCedula(ByRef rut As Int32, ByRef dv As String)
-        Dim rutConPuntos As String
-        rutConPuntos = rut.ToString().Trim() + "-" + dv
+        Dim rutConGuion As String
+        rutConGuion = rut.ToString().Trim() + "-" + dv
 
-        DALEmpresa.RetrocedeParaCedula(rutConPuntos)
+        DALEmpresa.RetrocedeParaCedula(rutConGuion)
     End Sub
 
     ''' <summary>
