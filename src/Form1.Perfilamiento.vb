@@ -293,7 +293,7 @@ Partial Public Class Form1
     ''' The Id column is kept in the table but left out of the style, so it is not shown and stays
     ''' available on each row. Source rows must have Id, Codigo and Descripcion columns.
     ''' </summary>
-    Private Sub LlenarGrillaSistemas(ByVal documentos As DataSet)
+    Private Sub LlenarGrillaSistemas(ByVal sistemas As DataSet)
 
         Dim tabla As New DataTable
         Dim Row As DataRow
@@ -303,8 +303,8 @@ Partial Public Class Form1
         combGridStyle.MappingName = "sistemas"
 
         Dim columnaSeleccionar As New DataGridBoolColumn
-        Dim columnaCodigoDoc As New DataGridTextBoxColumn
-        Dim columnaDescripcionDoc As New DataGridTextBoxColumn
+        Dim columnaCodigoSistema As New DataGridTextBoxColumn
+        Dim columnaDescripcionSistema As New DataGridTextBoxColumn
 
         With columnaSeleccionar
             .Width = 55
@@ -313,14 +313,14 @@ Partial Public Class Form1
             .ReadOnly = False
         End With
 
-        With columnaCodigoDoc
+        With columnaCodigoSistema
             .Width = 200
             .MappingName = "Codigo"
             .HeaderText = "Código"
             .ReadOnly = True
         End With
 
-        With columnaDescripcionDoc
+        With columnaDescripcionSistema
             .Width = 260
             .MappingName = "Descripcion"
             .HeaderText = "Descripción"
@@ -328,8 +328,8 @@ Partial Public Class Form1
         End With
         With combGridStyle.GridColumnStyles
             .Add(columnaSeleccionar)
-            .Add(columnaCodigoDoc)
-            .Add(columnaDescripcionDoc)
+            .Add(columnaCodigoSistema)
+            .Add(columnaDescripcionSistema)
         End With
 
         ' RemoveAt(0) requires an existing table style. It is swapped for the new one on every
@@ -360,14 +360,14 @@ Partial Public Class Form1
         tabla.Columns("Id").ColumnMapping = MappingType.Hidden
         ' With no tables or no rows, the grid gets an empty table and the previous rows are
         ' cleared.
-        If documentos.Tables.Count <> 0 Then
-            If documentos.Tables(0).Rows.Count <> 0 Then
-                For Each documento As DataRow In documentos.Tables(0).Rows
+        If sistemas.Tables.Count <> 0 Then
+            If sistemas.Tables(0).Rows.Count <> 0 Then
+                For Each sistema As DataRow In sistemas.Tables(0).Rows
                     Row = tabla.NewRow
                     Row("Seleccionar") = False
-                    Row("Id") = documento.Item("Id")
-                    Row("Codigo") = documento.Item("Codigo")
-                    Row("Descripcion") = documento.Item("Descripcion")
+                    Row("Id") = sistema.Item("Id")
+                    Row("Codigo") = sistema.Item("Codigo")
+                    Row("Descripcion") = sistema.Item("Descripcion")
                     tabla.Rows.Add(Row)
                 Next
             End If
