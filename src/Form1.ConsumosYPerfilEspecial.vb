@@ -164,13 +164,13 @@ Partial Public Class Form1
                 For Each Fila As DataRow In consumos.Tables(0).Rows
                     ' Values are set before Rows.Add because read-only columns reject changes only
                     ' once the row belongs to the table.
-                    Dim datosEmpresa As DataRow = dtConsumos.NewRow()
-                    datosEmpresa("FechaRegistro") = Fila("FechaRegistro")
-                    datosEmpresa("FechaConsumo") = Fila("FechaConsumo")
-                    datosEmpresa("Secuencia") = Fila("Secuencia")
-                    datosEmpresa("NumEnvio") = Fila("NumEnvio")
-                    datosEmpresa("Estado") = Fila("Estado")
-                    dtConsumos.Rows.Add(datosEmpresa)
+                    Dim consumo As DataRow = dtConsumos.NewRow()
+                    consumo("FechaRegistro") = Fila("FechaRegistro")
+                    consumo("FechaConsumo") = Fila("FechaConsumo")
+                    consumo("Secuencia") = Fila("Secuencia")
+                    consumo("NumEnvio") = Fila("NumEnvio")
+                    consumo("Estado") = Fila("Estado")
+                    dtConsumos.Rows.Add(consumo)
                 Next
             End If
         End If
