@@ -14,8 +14,8 @@ Partial Public Class Form1
                     Exit Sub
                 End If
                 ' Only an explicit No cancels; any other answer goes on to generate.
-                Dim mensaje As String = MsgBox("Se va a generar un consumo de folios para el rango de fechas seleccionado. Desea continuar?", vbQuestion + vbYesNo, "EXCELeINFO")
-                If mensaje = vbNo Then
+                Dim respuesta As MsgBoxResult = MsgBox("Se va a generar un consumo de folios para el rango de fechas seleccionado. Desea continuar?", vbQuestion + vbYesNo, "EXCELeINFO")
+                If respuesta = vbNo Then
                     Exit Sub
                 End If
                 ' Dates are sent as text in the current culture's short date format, so the
