@@ -55,50 +55,50 @@ Partial Public Class Form1
         pEspecial18 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioPerfilEspecial18")
         pEspecial19 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioPerfilEspecial19")
         pEspecial20 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioPerfilEspecial20")
-        Dim kCMF1 As Object
-        Dim kCMF2 As Object
-        Dim kCMF3 As Object
-        Dim kCMF4 As Object
-        Dim kCMF5 As Object
-        Dim kCMF6 As Object
-        Dim kCMF7 As Object
-        Dim kCMF8 As Object
-        Dim kCMF9 As Object
-        Dim kCMF10 As Object
-        kCMF1 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE1")
-        kCMF2 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE2")
-        kCMF3 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE3")
-        kCMF4 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE4")
-        kCMF5 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE5")
-        kCMF6 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE6")
-        kCMF7 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE7")
-        kCMF8 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE8")
-        kCMF9 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE9")
-        kCMF10 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE10")
-        Dim kCMF11 As Object
-        Dim kCMF12 As Object
-        Dim kCMF13 As Object
-        Dim kCMF14 As Object
-        Dim kCMF15 As Object
-        Dim kCMF16 As Object
-        Dim kCMF17 As Object
-        Dim kCMF18 As Object
-        Dim kCMF19 As Object
-        Dim kCMF20 As Object
-        kCMF11 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE11")
-        kCMF12 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE12")
-        kCMF13 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE13")
-        kCMF14 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE14")
-        kCMF15 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE15")
-        kCMF16 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE16")
-        kCMF17 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE17")
-        kCMF18 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE18")
-        kCMF19 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE19")
-        kCMF20 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE20")
+        Dim restringeFE1 As Object
+        Dim restringeFE2 As Object
+        Dim restringeFE3 As Object
+        Dim restringeFE4 As Object
+        Dim restringeFE5 As Object
+        Dim restringeFE6 As Object
+        Dim restringeFE7 As Object
+        Dim restringeFE8 As Object
+        Dim restringeFE9 As Object
+        Dim restringeFE10 As Object
+        restringeFE1 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE1")
+        restringeFE2 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE2")
+        restringeFE3 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE3")
+        restringeFE4 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE4")
+        restringeFE5 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE5")
+        restringeFE6 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE6")
+        restringeFE7 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE7")
+        restringeFE8 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE8")
+        restringeFE9 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE9")
+        restringeFE10 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE10")
+        Dim restringeFE11 As Object
+        Dim restringeFE12 As Object
+        Dim restringeFE13 As Object
+        Dim restringeFE14 As Object
+        Dim restringeFE15 As Object
+        Dim restringeFE16 As Object
+        Dim restringeFE17 As Object
+        Dim restringeFE18 As Object
+        Dim restringeFE19 As Object
+        Dim restringeFE20 As Object
+        restringeFE11 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE11")
+        restringeFE12 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE12")
+        restringeFE13 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE13")
+        restringeFE14 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE14")
+        restringeFE15 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE15")
+        restringeFE16 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE16")
+        restringeFE17 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE17")
+        restringeFE18 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE18")
+        restringeFE19 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE19")
+        restringeFE20 = System.Configuration.ConfigurationSettings.AppSettings.Item("usuarioRestringeFE20")
         ' Tabs 0 to 4, 6 and 9 are locked unless the Windows login matches one of the twenty
         ' usuarioRestringeFE names. Tabs 5, 7 and 8 are never locked here. The control must hold
         ' at least ten tabs, or TabPages(9) throws.
-        If Environment.UserName <> kCMF1 And Environment.UserName <> kCMF2 And Environment.UserName <> kCMF3 And Environment.UserName <> kCMF4 And Environment.UserName <> kCMF5 And Environment.UserName <> kCMF6 And Environment.UserName <> kCMF7 And Environment.UserName <> kCMF8 And Environment.UserName <> kCMF9 And Environment.UserName <> kCMF10 And Environment.UserName <> kCMF11 And Environment.UserName <> kCMF12 And Environment.UserName <> kCMF13 And Environment.UserName <> kCMF14 And Environment.UserName <> kCMF15 And Environment.UserName <> kCMF16 And Environment.UserName <> kCMF17 And Environment.UserName <> kCMF18 And Environment.UserName <> kCMF19 And Environment.UserName <> kCMF20 Then
+        If Environment.UserName <> restringeFE1 And Environment.UserName <> restringeFE2 And Environment.UserName <> restringeFE3 And Environment.UserName <> restringeFE4 And Environment.UserName <> restringeFE5 And Environment.UserName <> restringeFE6 And Environment.UserName <> restringeFE7 And Environment.UserName <> restringeFE8 And Environment.UserName <> restringeFE9 And Environment.UserName <> restringeFE10 And Environment.UserName <> restringeFE11 And Environment.UserName <> restringeFE12 And Environment.UserName <> restringeFE13 And Environment.UserName <> restringeFE14 And Environment.UserName <> restringeFE15 And Environment.UserName <> restringeFE16 And Environment.UserName <> restringeFE17 And Environment.UserName <> restringeFE18 And Environment.UserName <> restringeFE19 And Environment.UserName <> restringeFE20 Then
             TabControl1.TabPages(0).Enabled = False
             TabControl1.TabPages(1).Enabled = False
             TabControl1.TabPages(2).Enabled = False
