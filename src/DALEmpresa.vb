@@ -18,7 +18,7 @@ Public Class DALEmpresa
     Private Const SP_EMPRESA_OBTENER_RESOLUCIONES As String = "spdte_Empresa_ObtenerResoluciones"
     Private Const SP_AGREGAR_FORMATO_LOGO As String = "spint_Empresa_AgregarFormatoLogo"
     Private Const SP_ELIMINAR_DTE As String = "spdte_DTE_EliminarPorId"
-    Private Const SP_FINALIZA_ENROLAMINETO As String = "spenr_FinalizarProceso"
+    Private Const SP_FINALIZA_ENROLAMIENTO As String = "spenr_FinalizarProceso"
     Private Const SP_HABILITA_FACTURA_ELECTRONICA As String = "spper_HabilitarSistemaFacturaElectronica"
     Private Const SP_CLIENTE_OBTENER_POR_RUT As String = "spper_ClienteObtenerPorRut"
     Private Const SP_RETROCEDE_PARA_CERTIFICADO As String = "spenr_RetrocederParaCertificado"
@@ -60,15 +60,15 @@ Public Class DALEmpresa
     End Function
 
     Public Shared Function ObtenerTiposDeDocumentosUsadosPorEmpresa(ByVal idEmpresa As Long) As DataSet
-        Dim tiposDeDoumentos As DataSet
+        Dim tiposDeDocumentos As DataSet
         Dim cmd As New SqlClient.SqlCommand
 
         cmd.CommandText = DALEmpresa.SP_TIPOS_DE_DOCUMENTOS_USADOS_POR_EMPRESA
         cmd.Parameters.Add("@idEmpresa", SqlDbType.BigInt).Value = idEmpresa
         cmd.Parameters.Add("@todos", SqlDbType.Bit).Value = 0
-        tiposDeDoumentos = Util.ExecuteQuery(cmd)
+        tiposDeDocumentos = Util.ExecuteQuery(cmd)
 
-        Return tiposDeDoumentos
+        Return tiposDeDocumentos
     End Function
 
     Public Shared Sub ActualizarTiposDeDocumentosUsadosPorEmpresa(ByVal idEmpresa As Long, _
@@ -271,7 +271,7 @@ Public Class DALEmpresa
     ''' </summary>
     Public Shared Function FinalizaEnrolamiento(ByVal rut As String)
         Dim cmd As New SqlClient.SqlCommand
-        cmd.CommandText = DALEmpresa.SP_FINALIZA_ENROLAMINETO
+        cmd.CommandText = DALEmpresa.SP_FINALIZA_ENROLAMIENTO
         cmd.Parameters.Add("@RutEmpresa", SqlDbType.VarChar).Value = rut
         Util.ExecuteNonQuery(cmd, DALEmpresa.BD_CON_STRING_ENROLA)
     End Function

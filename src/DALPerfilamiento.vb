@@ -27,7 +27,7 @@ Public Class DALPerfilamiento
     Private Const SP_OBTENER_SISTEMAS_COMPUTACIONALES_GLOBALES_POR_RUT_CLIENTE As String = "spper_SistemaComputacionalGlobalObtenerPorRutEmpresa"
 
     Private Const SP_OBTENER_SUJETOS_CONTABLES_SIN_PERFIL_ESPECIAL As String = "spint_ObtenerSujetosContablesSinPerfilEspecial"
-    Private Const SP_CREAR_GRUPO_DE_USUARIO_PERFILES_PECIAL As String = "spint_CrearGrupoDeUsuarioPerfilEspecial"
+    Private Const SP_CREAR_GRUPO_DE_USUARIO_PERFIL_ESPECIAL As String = "spint_CrearGrupoDeUsuarioPerfilEspecial"
     Private Const SP_CREAR_PERFIL_ESPECIAL_CIRRUS As String = "spint_CrearPerfilEspecialCirrus"
     Private Const SP_CREAR_PERFIL_ESPECIAL As String = "spint_CrearPerfilEspecial"
 
@@ -188,7 +188,7 @@ Public Class DALPerfilamiento
         ' throw instead of returning 0.
         Dim sqlCmd As New SqlClient.SqlCommand
         CrearGrupoDeUsuarioPerfilEspecial = 0
-        sqlCmd.CommandText = SP_CREAR_GRUPO_DE_USUARIO_PERFILES_PECIAL
+        sqlCmd.CommandText = SP_CREAR_GRUPO_DE_USUARIO_PERFIL_ESPECIAL
         sqlCmd.Parameters.Add("@rutCliente", SqlDbType.Int).Value = rutCliente
         sqlCmd.Parameters.Add("@codigos", SqlDbType.VarChar).Value = codigosEmpresa
         sqlCmd.Parameters.Add("@idTipoSistema", SqlDbType.Int).Value = tipoSistemaId

@@ -276,8 +276,8 @@ Partial Public Class Form1
                 Dim documentosSeleccionados As New DataTable
 
                 'Creamos la columna Id para guardar los documentos seleccionados
-                Dim buscandocColumn As New DataColumn("Id", GetType(Long))
-                documentosSeleccionados.Columns.Add(buscandocColumn)
+                Dim columnId As New DataColumn("Id", GetType(Long))
+                documentosSeleccionados.Columns.Add(columnId)
 
                 For Each row As DataRow In todosLosDocumentos.Rows
 

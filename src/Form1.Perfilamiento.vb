@@ -158,8 +158,8 @@ Partial Public Class Form1
         If txtRutEmpresa.Text <> "" Then
 
 
-            Dim dsSitemas As DataSet = Perfilamiento.BuscarSistemasActivos(Me.empresa.Rut)
-            LlenarGrillaSistemas(dsSitemas)
+            Dim dsSistemas As DataSet = Perfilamiento.BuscarSistemasActivos(Me.empresa.Rut)
+            LlenarGrillaSistemas(dsSistemas)
         End If
     End Sub
 
